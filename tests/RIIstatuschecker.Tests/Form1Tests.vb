@@ -8,6 +8,43 @@ Imports RII_status_checker
 ''' </summary>
 Public Class Form1Tests
 
+    Private Const PortKey As String = "HARDWARE\DEVICEMAP\SERIALCOMM"
+    Private Const PortValue As String = "\Device\VCP0"
+
+    Private Shared Function ShownForm() As Form1
+        Dim form As New Form1
+        form.Show()
+        Return form
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function Listed(ByVal form As Form) As String()
+        Return Find(Of ListBox)(form, "lbCheckedNo").Items.Cast(Of String)().ToArray()
+    End Function
+
+    Private Shared Function CheckRange(ByVal form As Form, ByVal button As String, ByVal first As Integer, ByVal last As Integer) As String()
+        Find(Of NumericUpDown)(form, "nudFrom").Value = first
+        Find(Of NumericUpDown)(form, "nudTo").Value = last
+        Find(Of Button)(form, button).PerformClick()
+        Return Listed(form)
+    End Function
+
+    ''' <summary>Runs a check with the stand-in's port taken out of the registry.</summary>
+    Private Shared Sub WithoutPort(ByVal check As Action)
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(PortKey, True)
+            Dim port As Object = key.GetValue(PortValue)
+            key.DeleteValue(PortValue)
+            Try
+                check()
+            Finally
+                key.SetValue(PortValue, port)
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TheProgramStartsAndStaysOpen()
         Using program As Process = Process.Start("mono", """" & GetType(Form1).Assembly.Location & """")
@@ -24,6 +61,58 @@ Public Class Form1Tests
             Assert.Equal(CByte(&H59), form.DecimalToBCD(59))
             Assert.Equal(CByte(0), form.DecimalToBCD(0))
             Assert.Equal(CByte(&H99), form.DecimalToBCD(99))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckAdapterShowsThePortTypeAndFirmwareOrNoAdapter()
+        Using form As Form1 = ShownForm()
+            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            Assert.Equal(Microsoft.Win32.Registry.LocalMachine.OpenSubKey(PortKey).GetValue(PortValue), Find(Of Label)(form, "lblAdapter").Text)
+            Assert.Equal("Type: Raptor II HS", Find(Of Label)(form, "lblType").Text)
+            Assert.Equal("Firmware:  1. 7", Find(Of Label)(form, "lblFirmware").Text)
+
+            WithoutPort(Sub() Find(Of Button)(form, "btnCheck_adapter").PerformClick())
+            Assert.Equal("No adapter!", Find(Of Label)(form, "lblAdapter").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MarkerStatusListsTheRangeSkippingMultiplesOf16()
+        Using form As Form1 = ShownForm()
+            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            Assert.Equal({" 301   RAPTOR II/2S marker   ver. 1. 2", " 302  FAILURE!", " 303   RAPTOR 2SE marker   ver. 2. 0"},
+                         CheckRange(form, "btnWeapon_status", 301, 304))
+            Assert.Empty(CheckRange(form, "btnWeapon_status", 303, 301))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusChecksAskForTheAdapterFirst()
+        Using form As Form1 = ShownForm()
+            Dim messages As New List(Of String)
+            Using closer As New Timer With {.Interval = 200}
+                AddHandler closer.Tick, Sub()
+                                            For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                                messages.Add(open.Text)
+                                                open.Close()
+                                            Next
+                                        End Sub
+                closer.Start()
+                CheckRange(form, "btnWeapon_status", 1, 1)
+                CheckRange(form, "btnHead_status", 1, 1)
+            End Using
+            Assert.Equal({"RAPTOR II status checker", "RAPTOR II status checker"}, messages)
+            Assert.Empty(Listed(form))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HeadsetStatusListsHeadsetModels()
+        Using form As Form1 = ShownForm()
+            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            Assert.Equal({" 33   RAPTOR II/2S headset   ver. 1. 3", " 34   RAPTOR 2SE weapon   ver. 2. 1", " 35  FAILURE!"},
+                         CheckRange(form, "btnHead_status", 33, 35))
         End Using
     End Sub
 
