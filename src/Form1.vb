@@ -143,8 +143,10 @@ Public Class Form1
         Active_port = CheckSerialPort()
         If Active_port = "." Then
             lblAdapter.Text = "No adapter!"
+            Timer1.Stop()
         Else
             lblAdapter.Text = Active_port
+            Timer1.Start()
         End If
     End Sub
 

@@ -32,6 +32,19 @@ Public Class Form1Tests
         Return Listed(form)
     End Function
 
+    Private Shared Sub RunMessageLoop(ByVal milliseconds As Integer)
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While watch.ElapsedMilliseconds < milliseconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>The keep-alive requests that the stand-in has logged so far.</summary>
+    Private Shared Function KeepAlives() As Integer
+        Return IO.File.ReadAllLines(Environment.GetEnvironmentVariable("RAPTOR_ADAPTER_LOG")).Count(Function(line) line = "FD")
+    End Function
+
     ''' <summary>Runs a check with the stand-in's port taken out of the registry.</summary>
     Private Shared Sub WithoutPort(ByVal check As Action)
         Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(PortKey, True)
@@ -74,6 +87,22 @@ Public Class Form1Tests
 
             WithoutPort(Sub() Find(Of Button)(form, "btnCheck_adapter").PerformClick())
             Assert.Equal("No adapter!", Find(Of Label)(form, "lblAdapter").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeepAliveRunsOnlyWhileAnAdapterIsFound()
+        Using form As Form1 = ShownForm()
+            Dim before As Integer = KeepAlives()
+            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            RunMessageLoop(1200)
+            Assert.InRange(KeepAlives() - before, 2, 4)
+
+            WithoutPort(Sub() Find(Of Button)(form, "btnCheck_adapter").PerformClick())
+            RunMessageLoop(300)
+            before = KeepAlives()
+            RunMessageLoop(1200)
+            Assert.Equal(before, KeepAlives())
         End Using
     End Sub
 
