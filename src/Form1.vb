@@ -349,4 +349,10 @@ Public Class Form1
 
         Next Raptor_no
     End Sub
+
+    Private Sub lbCheckedNo_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lbCheckedNo.DoubleClick
+        Using Status_form As New Status
+            Status_form.ShowDialog()
+        End Using
+    End Sub
 End Class

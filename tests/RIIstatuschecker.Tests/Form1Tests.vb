@@ -40,6 +40,27 @@ Public Class Form1Tests
         End While
     End Sub
 
+    ''' <summary>
+    ''' Double-clicks the list, reads the Status dialog that opens and closes it with OK: its
+    ''' three lines, then its DialogResult.
+    ''' </summary>
+    Private Shared Function ShowStatus(ByVal form As Form) As String()
+        Dim shown As String() = {}
+        Using closer As New Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub()
+                                        For Each dialog As Status In Application.OpenForms.OfType(Of Status)().ToArray()
+                                            Find(Of Button)(dialog, "btnOK").PerformClick()
+                                            shown = {Find(Of Label)(dialog, "lblWeaponID").Text, Find(Of Label)(dialog, "lblWeaponType").Text,
+                                                     Find(Of Label)(dialog, "lblWeaponfirmware").Text, dialog.DialogResult.ToString()}
+                                        Next
+                                    End Sub
+            closer.Start()
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(Find(Of ListBox)(form, "lbCheckedNo"), {EventArgs.Empty})
+        End Using
+        Return shown
+    End Function
+
     ''' <summary>The keep-alive requests that the stand-in has logged so far.</summary>
     Private Shared Function KeepAlives() As Integer
         Return IO.File.ReadAllLines(Environment.GetEnvironmentVariable("RAPTOR_ADAPTER_LOG")).Count(Function(line) line = "FD")
@@ -133,6 +154,19 @@ Public Class Form1Tests
             End Using
             Assert.Equal({"RAPTOR II status checker", "RAPTOR II status checker"}, messages)
             Assert.Empty(Listed(form))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickShowsTheLastUnitInStatus()
+        Using form As Form1 = ShownForm()
+            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckRange(form, "btnWeapon_status", 522, 522)
+            Assert.Equal({"WeaponID:  522", "Weapon type: RAPTOR II", "Weapon firmware:  1. 2", "OK"}, ShowStatus(form))
+            CheckRange(form, "btnHead_status", 33, 33)
+            Assert.Equal("Weapon type: RAPTOR II fejpánt", ShowStatus(form)(1))
+            CheckRange(form, "btnHead_status", 34, 34)
+            Assert.Equal("Weapon type:", ShowStatus(form)(1))
         End Using
     End Sub
 
