@@ -1,5 +1,3 @@
-Imports RII_status_checker
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -20,6 +18,10 @@ Public Class Form1Tests
     Private Shared Function Find(Of T As Control)(ByVal form As Form, ByVal name As String) As T
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
+
+    Private Shared Sub CheckAdapter(ByVal form As Form)
+        Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+    End Sub
 
     Private Shared Function Listed(ByVal form As Form) As String()
         Return Find(Of ListBox)(form, "lbCheckedNo").Items.Cast(Of String)().ToArray()
@@ -101,12 +103,12 @@ Public Class Form1Tests
     <Fact>
     Public Sub CheckAdapterShowsThePortTypeAndFirmwareOrNoAdapter()
         Using form As Form1 = ShownForm()
-            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckAdapter(form)
             Assert.Equal(Microsoft.Win32.Registry.LocalMachine.OpenSubKey(PortKey).GetValue(PortValue), Find(Of Label)(form, "lblAdapter").Text)
             Assert.Equal("Type: Raptor II HS", Find(Of Label)(form, "lblType").Text)
             Assert.Equal("Firmware:  1. 7", Find(Of Label)(form, "lblFirmware").Text)
 
-            WithoutPort(Sub() Find(Of Button)(form, "btnCheck_adapter").PerformClick())
+            WithoutPort(Sub() CheckAdapter(form))
             Assert.Equal("No adapter!", Find(Of Label)(form, "lblAdapter").Text)
         End Using
     End Sub
@@ -115,11 +117,11 @@ Public Class Form1Tests
     Public Sub KeepAliveRunsOnlyWhileAnAdapterIsFound()
         Using form As Form1 = ShownForm()
             Dim before As Integer = KeepAlives()
-            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckAdapter(form)
             RunMessageLoop(1200)
             Assert.InRange(KeepAlives() - before, 2, 4)
 
-            WithoutPort(Sub() Find(Of Button)(form, "btnCheck_adapter").PerformClick())
+            WithoutPort(Sub() CheckAdapter(form))
             RunMessageLoop(300)
             before = KeepAlives()
             RunMessageLoop(1200)
@@ -130,7 +132,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub MarkerStatusListsTheRangeSkippingMultiplesOf16()
         Using form As Form1 = ShownForm()
-            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckAdapter(form)
             Assert.Equal({" 301   RAPTOR II/2S marker   ver. 1. 2", " 302  FAILURE!", " 303   RAPTOR 2SE marker   ver. 2. 0"},
                          CheckRange(form, "btnWeapon_status", 301, 304))
             Assert.Empty(CheckRange(form, "btnWeapon_status", 303, 301))
@@ -160,7 +162,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub DoubleClickShowsTheLastUnitInStatus()
         Using form As Form1 = ShownForm()
-            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckAdapter(form)
             CheckRange(form, "btnWeapon_status", 522, 522)
             Assert.Equal({"WeaponID:  522", "Weapon type: RAPTOR II", "Weapon firmware:  1. 2", "OK"}, ShowStatus(form))
             CheckRange(form, "btnHead_status", 33, 33)
@@ -173,7 +175,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub HeadsetStatusListsHeadsetModels()
         Using form As Form1 = ShownForm()
-            Find(Of Button)(form, "btnCheck_adapter").PerformClick()
+            CheckAdapter(form)
             Assert.Equal({" 33   RAPTOR II/2S headset   ver. 1. 3", " 34   RAPTOR 2SE weapon   ver. 2. 1", " 35  FAILURE!"},
                          CheckRange(form, "btnHead_status", 33, 35))
         End Using
