@@ -43,24 +43,35 @@ Public Class Form1Tests
     End Sub
 
     ''' <summary>
-    ''' Double-clicks the list, reads the Status dialog that opens and closes it with OK: its
-    ''' three lines, then its DialogResult.
+    ''' Runs an action while each modal dialog that it opens is handed to answer, which reads and
+    ''' closes it; gives what answer read.
     ''' </summary>
-    Private Shared Function ShowStatus(ByVal form As Form) As String()
-        Dim shown As String() = {}
+    Private Shared Function AnswerDialogs(Of T)(ByVal action As Action, ByVal answer As Func(Of Form, T)) As List(Of T)
+        Dim answers As New List(Of T)
         Using closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
-                                        For Each dialog As Status In Application.OpenForms.OfType(Of Status)().ToArray()
-                                            Find(Of Button)(dialog, "btnOK").PerformClick()
-                                            shown = {Find(Of Label)(dialog, "lblWeaponID").Text, Find(Of Label)(dialog, "lblWeaponType").Text,
-                                                     Find(Of Label)(dialog, "lblWeaponfirmware").Text, dialog.DialogResult.ToString()}
+                                        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                            answers.Add(answer(dialog))
                                         Next
                                     End Sub
             closer.Start()
-            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                Invoke(Find(Of ListBox)(form, "lbCheckedNo"), {EventArgs.Empty})
+            action()
         End Using
-        Return shown
+        Return answers
+    End Function
+
+    ''' <summary>
+    ''' Double-clicks the list and closes the Status dialog that opens with OK: its three lines,
+    ''' then its DialogResult.
+    ''' </summary>
+    Private Shared Function ShowStatus(ByVal form As Form) As String()
+        Return AnswerDialogs(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                 Invoke(Find(Of ListBox)(form, "lbCheckedNo"), {EventArgs.Empty}),
+                             Function(dialog)
+                                 Find(Of Button)(dialog, "btnOK").PerformClick()
+                                 Return {Find(Of Label)(dialog, "lblWeaponID").Text, Find(Of Label)(dialog, "lblWeaponType").Text,
+                                         Find(Of Label)(dialog, "lblWeaponfirmware").Text, dialog.DialogResult.ToString()}
+                             End Function).Single()
     End Function
 
     ''' <summary>The keep-alive requests that the stand-in has logged so far.</summary>
@@ -142,18 +153,14 @@ Public Class Form1Tests
     <Fact>
     Public Sub StatusChecksAskForTheAdapterFirst()
         Using form As Form1 = ShownForm()
-            Dim messages As New List(Of String)
-            Using closer As New Timer With {.Interval = 200}
-                AddHandler closer.Tick, Sub()
-                                            For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
-                                                messages.Add(open.Text)
-                                                open.Close()
-                                            Next
-                                        End Sub
-                closer.Start()
-                CheckRange(form, "btnWeapon_status", 1, 1)
-                CheckRange(form, "btnHead_status", 1, 1)
-            End Using
+            Dim messages As List(Of String) = AnswerDialogs(Sub()
+                                                                CheckRange(form, "btnWeapon_status", 1, 1)
+                                                                CheckRange(form, "btnHead_status", 1, 1)
+                                                            End Sub,
+                                                            Function(dialog)
+                                                                dialog.Close()
+                                                                Return dialog.Text
+                                                            End Function)
             Assert.Equal({"RAPTOR II status checker", "RAPTOR II status checker"}, messages)
             Assert.Empty(Listed(form))
         End Using
