@@ -214,8 +214,10 @@ Public Class Form1
                         könyvtár = Timer - eddig
                     End While
 
+                    ' Bytes that have not come within the 2 seconds read as zeros, so a unit that
+                    ' does not answer is listed as FAILURE.
                     For Counter = 0 To 5
-                        Weapon_data(Counter) = CType(sp.ReadByte, Byte)
+                        Weapon_data(Counter) = If(sp.BytesToRead > 0, CType(sp.ReadByte, Byte), CByte(0))
                     Next Counter
 
                     ' In the reply, bytes 0 and 1 echo the number low byte first, byte 2 is the
@@ -323,7 +325,7 @@ Public Class Form1
                     End While
 
                     For Counter = 0 To 5
-                        Weapon_data(Counter) = CType(sp.ReadByte, Byte)
+                        Weapon_data(Counter) = If(sp.BytesToRead > 0, CType(sp.ReadByte, Byte), CByte(0))
                     Next Counter
 
                     Counter1 = CType(Weapon_data(0) + Weapon_data(1) * 256, UInt16)

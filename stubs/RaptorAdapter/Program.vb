@@ -20,7 +20,9 @@ Module Program
                 adapter = New Byte() {&HAA, CByte(fields(1)), CByte(version(1)), CByte(version(0))}
             Else
                 Dim command As Integer = If(fields(0) = "marker", 192, 193)
-                units(command & " " & CInt(fields(1))) = New Byte() {CByte(fields(2)), CByte(version(1)), CByte(version(0))}
+                ' A "silent" unit keeps no reply and sends nothing back.
+                units(command & " " & CInt(fields(1))) = If(fields(2) = "silent", New Byte() {},
+                                                            New Byte() {CByte(fields(2)), CByte(version(1)), CByte(version(0))})
             End If
         Next
 
@@ -45,9 +47,9 @@ Module Program
                 request = {CByte(first), CByte(port.ReadByte()), CByte(port.ReadByte()), CByte(port.ReadByte())}
                 Dim unit As Byte() = Nothing
                 If units.TryGetValue(request(1) & " " & (request(2) + request(3) * 256), unit) Then
-                    reply = {request(2), request(3), unit(0), unit(1), unit(2), &H80}
+                    If unit.Length > 0 Then reply = {request(2), request(3), unit(0), unit(1), unit(2), &H80}
                 Else
-                    ' A unit that does not answer: the echo and a status byte other than &H80.
+                    ' A number that the units file lacks: the echo and a status byte other than &H80.
                     reply = {request(2), request(3), 0, 0, 0, 0}
                 End If
             End If

@@ -34,6 +34,23 @@ Public Class Form1Tests
         Return Listed(form)
     End Function
 
+    ''' <summary>
+    ''' Checks a range in a form of its own on a thread of its own, so that a check that never
+    ''' ends fails the test and does not stop the run.
+    ''' </summary>
+    Private Shared Function CheckRangeInTime(ByVal button As String, ByVal first As Integer, ByVal last As Integer) As String()
+        Dim result As String() = Nothing
+        Dim check As New Threading.Thread(Sub()
+                                              Using form As Form1 = ShownForm()
+                                                  CheckAdapter(form)
+                                                  result = CheckRange(form, button, first, last)
+                                              End Using
+                                          End Sub) With {.IsBackground = True}
+        check.Start()
+        Assert.True(check.Join(30000), "the check did not end")
+        Return result
+    End Function
+
     Private Shared Sub RunMessageLoop(ByVal milliseconds As Integer)
         Dim watch As Stopwatch = Stopwatch.StartNew()
         While watch.ElapsedMilliseconds < milliseconds
@@ -142,10 +159,10 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub MarkerStatusListsTheRangeSkippingMultiplesOf16()
+        Assert.Equal({" 301   RAPTOR II/2S marker   ver. 1. 2", " 302  FAILURE!", " 303   RAPTOR 2SE marker   ver. 2. 0", " 305  FAILURE!"},
+                     CheckRangeInTime("btnWeapon_status", 301, 305))
         Using form As Form1 = ShownForm()
             CheckAdapter(form)
-            Assert.Equal({" 301   RAPTOR II/2S marker   ver. 1. 2", " 302  FAILURE!", " 303   RAPTOR 2SE marker   ver. 2. 0"},
-                         CheckRange(form, "btnWeapon_status", 301, 304))
             Assert.Empty(CheckRange(form, "btnWeapon_status", 303, 301))
         End Using
     End Sub
@@ -181,11 +198,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub HeadsetStatusListsHeadsetModels()
-        Using form As Form1 = ShownForm()
-            CheckAdapter(form)
-            Assert.Equal({" 33   RAPTOR II/2S headset   ver. 1. 3", " 34   RAPTOR 2SE weapon   ver. 2. 1", " 35  FAILURE!"},
-                         CheckRange(form, "btnHead_status", 33, 35))
-        End Using
+        Assert.Equal({" 33   RAPTOR II/2S headset   ver. 1. 3", " 34   RAPTOR 2SE weapon   ver. 2. 1", " 35  FAILURE!", " 36  FAILURE!"},
+                     CheckRangeInTime("btnHead_status", 33, 36))
     End Sub
 
 End Class
