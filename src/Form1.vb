@@ -160,7 +160,7 @@ Public Class Form1
         Dim Counter As UShort, Counter1 As UShort
         Dim X_10 As String
         Dim tempsor(0 To 2) As Byte
-        Dim Raptor_no As UShort
+        Dim Raptor_no As Integer
 
         lbCheckedNo.Items.Clear()
 
@@ -278,7 +278,7 @@ Public Class Form1
         Dim Counter As UShort, Counter1 As UShort
         Dim X_10 As String
         Dim tempsor(0 To 2) As Byte
-        Dim Raptor_no As UShort
+        Dim Raptor_no As Integer
 
         lbCheckedNo.Items.Clear()
 
