@@ -59,10 +59,11 @@ Public Class Form1
             könyvtár = 0
             sp.Write(Serial_data, 0, 1)
             bytecounter = 0
-            ' Waits up to 2 seconds of Timer time, which counts in seconds, for the four-byte
-            ' reply.
+            ' Waits up to 2 seconds of Timer time, which counts in seconds from midnight, for the
+            ' four-byte reply. The time taken is counted modulo a day, so that it stays right when
+            ' a wait passes midnight.
             While (könyvtár < 2 And bytecounter < 4)
-                könyvtár = Timer - time_start
+                könyvtár = (Timer - time_start + 86400) Mod 86400
                 bytecounter = sp.BytesToRead
             End While
 
@@ -172,7 +173,7 @@ Public Class Form1
             eddig = Timer
             könyvtár = 0
             Do Until könyvtár >= 0.5
-                könyvtár = Timer - eddig
+                könyvtár = (Timer - eddig + 86400) Mod 86400
             Loop
 
             ' The command is 192 followed by the number, low byte first. For example, 300 gives
@@ -211,7 +212,7 @@ Public Class Form1
                     sp.Write(Weapon_program, 0, 3)
 
                     While (könyvtár < 2 And sp.BytesToRead < 6)
-                        könyvtár = Timer - eddig
+                        könyvtár = (Timer - eddig + 86400) Mod 86400
                     End While
 
                     ' Bytes that have not come within the 2 seconds read as zeros, so a unit that
@@ -288,7 +289,7 @@ Public Class Form1
             eddig = Timer
             könyvtár = 0
             Do Until könyvtár >= 0.5
-                könyvtár = Timer - eddig
+                könyvtár = (Timer - eddig + 86400) Mod 86400
             Loop
 
             weapon_program(0) = 193
@@ -321,7 +322,7 @@ Public Class Form1
                     sp.Write(Weapon_program, 0, 3)
 
                     While (könyvtár < 2 And sp.BytesToRead < 6)
-                        könyvtár = Timer - eddig
+                        könyvtár = (Timer - eddig + 86400) Mod 86400
                     End While
 
                     For Counter = 0 To 5
