@@ -22,7 +22,7 @@ Public Class Form1
         Dim time_start As Double
         Dim Blok As Byte
         Dim Serial As Byte
-        Dim könyvtár As Double
+        Dim elapsed As Double
 
         If sp.IsOpen Then
             sp.Close()
@@ -56,14 +56,14 @@ Public Class Form1
 
             Serial_data(0) = &HAA
             time_start = Timer
-            könyvtár = 0
+            elapsed = 0
             sp.Write(Serial_data, 0, 1)
             bytecounter = 0
             ' Waits up to 2 seconds of Timer time, which counts in seconds from midnight, for the
             ' four-byte reply. The time taken is counted modulo a day, so that it stays right when
             ' a wait passes midnight.
-            While (könyvtár < 2 And bytecounter < 4)
-                könyvtár = (Timer - time_start + 86400) Mod 86400
+            While (elapsed < 2 And bytecounter < 4)
+                elapsed = (Timer - time_start + 86400) Mod 86400
                 bytecounter = sp.BytesToRead
             End While
 
@@ -157,7 +157,7 @@ Public Class Form1
     ''' </summary>
     Private Sub btnWeapon_status_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWeapon_status.Click
         Dim eddig As Double
-        Dim könyvtár As Double
+        Dim elapsed As Double
         Dim Counter As UShort, Counter1 As UShort
         Dim X_10 As String
         Dim tempsor(0 To 2) As Byte
@@ -171,9 +171,9 @@ Public Class Form1
             ' Waits half a second between units, and the form does not respond while this loop
             ' spins.
             eddig = Timer
-            könyvtár = 0
-            Do Until könyvtár >= 0.5
-                könyvtár = (Timer - eddig + 86400) Mod 86400
+            elapsed = 0
+            Do Until elapsed >= 0.5
+                elapsed = (Timer - eddig + 86400) Mod 86400
             Loop
 
             ' The command is 192 followed by the number, low byte first. For example, 300 gives
@@ -203,16 +203,16 @@ Public Class Form1
                 Using sp = My.Computer.Ports.OpenSerialPort(Active_port, adapter_baud)
 
                     eddig = Timer
-                    könyvtár = 0
+                    elapsed = 0
                     ' The single 192 byte goes out before the three-byte command.
                     sp.Write(tempsor, 0, 1)
 
                     eddig = Timer
-                    könyvtár = 0
+                    elapsed = 0
                     sp.Write(Weapon_program, 0, 3)
 
-                    While (könyvtár < 2 And sp.BytesToRead < 6)
-                        könyvtár = (Timer - eddig + 86400) Mod 86400
+                    While (elapsed < 2 And sp.BytesToRead < 6)
+                        elapsed = (Timer - eddig + 86400) Mod 86400
                     End While
 
                     ' Bytes that have not come within the 2 seconds read as zeros, so a unit that
@@ -275,7 +275,7 @@ Public Class Form1
     ''' </summary>
     Private Sub btnHead_status_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHead_status.Click
         Dim eddig As Double
-        Dim könyvtár As Double
+        Dim elapsed As Double
         Dim Counter As UShort, Counter1 As UShort
         Dim X_10 As String
         Dim tempsor(0 To 2) As Byte
@@ -287,9 +287,9 @@ Public Class Form1
 
 
             eddig = Timer
-            könyvtár = 0
-            Do Until könyvtár >= 0.5
-                könyvtár = (Timer - eddig + 86400) Mod 86400
+            elapsed = 0
+            Do Until elapsed >= 0.5
+                elapsed = (Timer - eddig + 86400) Mod 86400
             Loop
 
             weapon_program(0) = 193
@@ -314,15 +314,15 @@ Public Class Form1
                 Using sp = My.Computer.Ports.OpenSerialPort(Active_port, adapter_baud)
 
                     eddig = Timer
-                    könyvtár = 0
+                    elapsed = 0
                     sp.Write(tempsor, 0, 1)
 
                     eddig = Timer
-                    könyvtár = 0
+                    elapsed = 0
                     sp.Write(Weapon_program, 0, 3)
 
-                    While (könyvtár < 2 And sp.BytesToRead < 6)
-                        könyvtár = (Timer - eddig + 86400) Mod 86400
+                    While (elapsed < 2 And sp.BytesToRead < 6)
+                        elapsed = (Timer - eddig + 86400) Mod 86400
                     End While
 
                     For Counter = 0 To 5
