@@ -158,8 +158,8 @@ Public Class Form1
     Private Sub btnWeapon_status_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWeapon_status.Click
         Dim eddig As Double
         Dim elapsed As Double
-        Dim Counter As UShort, Counter1 As UShort
-        Dim X_10 As String
+        Dim Counter As UShort, Echo_no As UShort
+        Dim Item_text As String
         Dim tempsor(0 To 2) As Byte
         Dim Raptor_no As Integer
 
@@ -223,19 +223,19 @@ Public Class Form1
 
                     ' In the reply, bytes 0 and 1 echo the number low byte first, byte 2 is the
                     ' model code, bytes 4 and 3 are the version, and byte 5 must be &H80.
-                    Counter1 = CType(Weapon_data(0) + Weapon_data(1) * 256, UInt16)
-                    If (Counter1 = Raptor_no And Weapon_data(5) = &H80) Then
-                        X_10 = Str(Counter1)
+                    Echo_no = Weapon_data(0) + Weapon_data(1) * 256
+                    If (Echo_no = Raptor_no And Weapon_data(5) = &H80) Then
+                        Item_text = Str(Echo_no)
 
-                        If Weapon_data(2) = 1 Then X_10 = X_10 & "   RAPTOR II/2S marker"
-                        If Weapon_data(2) = 6 Then X_10 = X_10 & "   RAPTOR 2SE marker"
-                        X_10 = X_10 & "   ver." & Str(Weapon_data(4)) & "." & Str(Weapon_data(3))
+                        If Weapon_data(2) = 1 Then Item_text = Item_text & "   RAPTOR II/2S marker"
+                        If Weapon_data(2) = 6 Then Item_text = Item_text & "   RAPTOR 2SE marker"
+                        Item_text = Item_text & "   ver." & Str(Weapon_data(4)) & "." & Str(Weapon_data(3))
 
-                        lbCheckedNo.Items.Add(X_10)
+                        lbCheckedNo.Items.Add(Item_text)
                     Else
                         ' A wrong echo or a wrong status byte lists the unit as FAILURE.
-                        X_10 = Str(Raptor_no) & "  FAILURE!"
-                        lbCheckedNo.Items.Add(X_10)
+                        Item_text = Str(Raptor_no) & "  FAILURE!"
+                        lbCheckedNo.Items.Add(Item_text)
                     End If
 
 
@@ -276,8 +276,8 @@ Public Class Form1
     Private Sub btnHead_status_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHead_status.Click
         Dim eddig As Double
         Dim elapsed As Double
-        Dim Counter As UShort, Counter1 As UShort
-        Dim X_10 As String
+        Dim Counter As UShort, Echo_no As UShort
+        Dim Item_text As String
         Dim tempsor(0 To 2) As Byte
         Dim Raptor_no As Integer
 
@@ -329,18 +329,18 @@ Public Class Form1
                         Weapon_data(Counter) = If(sp.BytesToRead > 0, CType(sp.ReadByte, Byte), CByte(0))
                     Next Counter
 
-                    Counter1 = CType(Weapon_data(0) + Weapon_data(1) * 256, UInt16)
-                    If (Counter1 = Raptor_no And Weapon_data(5) = &H80) Then
-                        X_10 = Str(Counter1)
+                    Echo_no = Weapon_data(0) + Weapon_data(1) * 256
+                    If (Echo_no = Raptor_no And Weapon_data(5) = &H80) Then
+                        Item_text = Str(Echo_no)
 
-                        If Weapon_data(2) = 5 Then X_10 = X_10 & "   RAPTOR II/2S headset"
-                        If Weapon_data(2) = 6 Then X_10 = X_10 & "   RAPTOR 2SE weapon"
-                        X_10 = X_10 & "   ver." & Str(Weapon_data(4)) & "." & Str(Weapon_data(3))
+                        If Weapon_data(2) = 5 Then Item_text = Item_text & "   RAPTOR II/2S headset"
+                        If Weapon_data(2) = 6 Then Item_text = Item_text & "   RAPTOR 2SE weapon"
+                        Item_text = Item_text & "   ver." & Str(Weapon_data(4)) & "." & Str(Weapon_data(3))
 
-                        lbCheckedNo.Items.Add(X_10)
+                        lbCheckedNo.Items.Add(Item_text)
                     Else
-                        X_10 = Str(Raptor_no) & "  FAILURE!"
-                        lbCheckedNo.Items.Add(X_10)
+                        Item_text = Str(Raptor_no) & "  FAILURE!"
+                        lbCheckedNo.Items.Add(Item_text)
                     End If
 
 
