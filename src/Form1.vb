@@ -13,15 +13,14 @@ Public Class Form1
         ' bytes, or "." when none did.
         Dim oResults(0 To 255) As String
         Dim portNo As Byte
-        Dim i, strKey As String
+        Dim port_name, strKey As String
         Dim sp As New SerialPort
-        Dim port_found As String = ""
+        Dim type_text As String = ""
         Dim oResultCount As Byte
 
         Dim Serial_data(0 To 13) As Byte
         Dim time_start As Double
         Dim Blok As Byte
-        Dim Serial As Byte
         Dim elapsed As Double
 
         If sp.IsOpen Then
@@ -33,9 +32,9 @@ Public Class Form1
         ' are kept and the Byte counter cannot wrap.
         For portNo = 0 To 254
             strKey = "VCP" & portNo
-            i = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\HARDWARE\DEVICEMAP\SERIALCOMM", "\Device\" & strKey, Nothing)
-            If Not i = Nothing Then
-                oResults(oResultCount) = i
+            port_name = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\HARDWARE\DEVICEMAP\SERIALCOMM", "\Device\" & strKey, Nothing)
+            If Not port_name = Nothing Then
+                oResults(oResultCount) = port_name
                 oResultCount = oResultCount + 1
             End If
         Next
@@ -73,8 +72,7 @@ Public Class Form1
                 Next
 
                 For Blok = 0 To bytecounter - 1
-                    Serial = sp.ReadByte
-                    Serial_data(Blok) = Serial
+                    Serial_data(Blok) = sp.ReadByte
                 Next
 
                 ' If several ports answer, the last one wins, and the labels show its values.
@@ -82,12 +80,12 @@ Public Class Form1
                 ' Only type 5 sets adapter_baud; any other type leaves the previous value in
                 ' place.
                 If Serial_data(1) = 5 Then
-                    port_found = "Type: Raptor II HS"
+                    type_text = "Type: Raptor II HS"
                     adapter_type = 5
                     adapter_baud = 115200
                 End If
 
-                lblType.Text = port_found
+                lblType.Text = type_text
                 ' Major is byte 3 and minor is byte 2. Str pads non-negative numbers with a space,
                 ' so 1 and 7 show as "Firmware:  1. 7".
                 lblFirmware.Text = "Firmware: " & Str(Serial_data(3)) & "." & Str(Serial_data(2))
