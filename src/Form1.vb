@@ -163,7 +163,7 @@ Public Class Form1
 
         lbCheckedNo.Items.Clear()
 
-        For Raptor_no = CType(Me.nudFrom.Value, UInt16) To CType(Me.nudTo.Value, UInt16)
+        For Raptor_no = Me.nudFrom.Value To Me.nudTo.Value
 
 
             ' Waits half a second between units, and the form does not respond while this loop
@@ -207,7 +207,7 @@ Public Class Form1
 
                     eddig = Timer
                     elapsed = 0
-                    sp.Write(Weapon_program, 0, 3)
+                    sp.Write(weapon_program, 0, 3)
 
                     While (elapsed < 2 And sp.BytesToRead < 6)
                         elapsed = (Timer - eddig + 86400) Mod 86400
@@ -216,7 +216,7 @@ Public Class Form1
                     ' Bytes that have not come within the 2 seconds read as zeros, so a unit that
                     ' does not answer is listed as FAILURE.
                     For Counter = 0 To 5
-                        Weapon_data(Counter) = If(sp.BytesToRead > 0, CType(sp.ReadByte, Byte), CByte(0))
+                        Weapon_data(Counter) = If(sp.BytesToRead > 0, sp.ReadByte, 0)
                     Next Counter
 
                     ' In the reply, bytes 0 and 1 echo the number low byte first, byte 2 is the
@@ -281,7 +281,7 @@ Public Class Form1
 
         lbCheckedNo.Items.Clear()
 
-        For Raptor_no = CType(Me.nudFrom.Value, UInt16) To CType(Me.nudTo.Value, UInt16)
+        For Raptor_no = Me.nudFrom.Value To Me.nudTo.Value
 
 
             eddig = Timer
@@ -317,14 +317,14 @@ Public Class Form1
 
                     eddig = Timer
                     elapsed = 0
-                    sp.Write(Weapon_program, 0, 3)
+                    sp.Write(weapon_program, 0, 3)
 
                     While (elapsed < 2 And sp.BytesToRead < 6)
                         elapsed = (Timer - eddig + 86400) Mod 86400
                     End While
 
                     For Counter = 0 To 5
-                        Weapon_data(Counter) = If(sp.BytesToRead > 0, CType(sp.ReadByte, Byte), CByte(0))
+                        Weapon_data(Counter) = If(sp.BytesToRead > 0, sp.ReadByte, 0)
                     Next Counter
 
                     Echo_no = Weapon_data(0) + Weapon_data(1) * 256
